@@ -156,11 +156,11 @@ namespace PelvaLor
                 ArrayList filecheck = new ArrayList();                
                 // Every file is checked, even after one is missing, so the error can name all the
                 // missing files at once.
-                FileInfo checkfilecss = new FileInfo(fbd.SelectedPath.ToString() + "\\template.css");
-                FileInfo checkfilehtml = new FileInfo(fbd.SelectedPath.ToString() + "\\template.html");
-                FileInfo checkfiledata = new FileInfo(fbd.SelectedPath.ToString() + "\\theme.dat");
-                FileInfo checkfileacss = new FileInfo(fbd.SelectedPath.ToString() + "\\admintemplate.css");
-                FileInfo checkfilesmilies = new FileInfo(fbd.SelectedPath.ToString() + "\\smilies.html");
+                FileInfo checkfilecss = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "template.css"));
+                FileInfo checkfilehtml = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "template.html"));
+                FileInfo checkfiledata = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "theme.dat"));
+                FileInfo checkfileacss = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "admintemplate.css"));
+                FileInfo checkfilesmilies = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "smilies.html"));
                 // Next free key in CSSFiles; it only advances when a stylesheet loads, keeping the
                 // keys contiguous.
                 int cssfilevariablestorage = 0;
@@ -168,7 +168,7 @@ namespace PelvaLor
                     filecheck.Add("template.css");
                 else
                 {
-                    this.templatecsscontents = this.loadTextFile(fbd.SelectedPath.ToString() + "\\template.css");
+                    this.templatecsscontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "template.css"));
                     // Add throws on a duplicate key, so a second load on the same parser fails
                     // here.
                     CSSFiles.Add(cssfilevariablestorage, this.templatecsscontents);
@@ -178,18 +178,18 @@ namespace PelvaLor
                 if (!checkfilehtml.Exists)
                     filecheck.Add("template.html");
                 else
-                    this.templatehtmlcontents = this.loadTextFile(fbd.SelectedPath.ToString() + "\\template.html");
+                    this.templatehtmlcontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "template.html"));
 
                 if (!checkfiledata.Exists)
                     filecheck.Add("theme.dat");
                 else
-                    this.themedatacontents = this.loadTextFile(fbd.SelectedPath.ToString() + "\\theme.dat");
+                    this.themedatacontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "theme.dat"));
 
                 if (!checkfileacss.Exists)
                     filecheck.Add("admintemplate.css");
                 else
                 {
-                    this.admincsscontents = this.loadTextFile(fbd.SelectedPath.ToString() + "\\admintemplate.css");
+                    this.admincsscontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "admintemplate.css"));
                     CSSFiles.Add(cssfilevariablestorage, this.admincsscontents);
                     cssfilevariablestorage++;
                 }
@@ -197,7 +197,7 @@ namespace PelvaLor
                 if (!checkfilesmilies.Exists)
                     filecheck.Add("smilies.html");
                 else
-                    this.smiliescontents = this.loadTextFile(fbd.SelectedPath.ToString() + "\\smilies.html");
+                    this.smiliescontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "smilies.html"));
 
                 if (filecheck.Count > 0)
                 {
