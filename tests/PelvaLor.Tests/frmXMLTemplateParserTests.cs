@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using System.Xml.Linq;
 using Xunit;
 
@@ -17,7 +18,8 @@ namespace PelvaLor.Tests
         private readonly string theme;
         private readonly string output = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName());
         private readonly string workingDirectory = Environment.CurrentDirectory;
-        private readonly frmXMLTemplateParser window = new frmXMLTemplateParser();
+        private readonly frmMain main = new frmMain();
+        private readonly frmXMLTemplateParser window;
         private readonly List<string> messages = new List<string>();
 
         public frmXMLTemplateParserTests()
@@ -28,12 +30,15 @@ namespace PelvaLor.Tests
             Environment.CurrentDirectory = output;
             foreach (string file in ThemeFiles)
                 File.WriteAllText(Path.Combine(theme, file), "");
-            window.Show();
+            main.Show();
+            main.xmlTemplateParserToolStripMenuItem.PerformClick();
+            window = (frmXMLTemplateParser)Application.OpenForms["frmXMLTemplateParser"];
         }
 
         public void Dispose()
         {
             window.Dispose();
+            main.Dispose();
             Environment.CurrentDirectory = workingDirectory;
             Directory.Delete(theme, true);
             Directory.Delete(output, true);
