@@ -65,10 +65,10 @@ Public Class Wizard
         AddField(Frame4, 2, "Link hover:", linkhover, PictureBox9)
         AddField(Frame4, 3, "Title text:", titletext, PictureBox10)
         AddField(Frame4, 4, "Bots:", bots, PictureBox11)
-        AddButton(Button1, "&Preview Colors", 12)
-        AddButton(back, "< &Back", 240)
-        AddButton(nextt, "&Next >", 325)
-        AddButton(finish, "&Finish", 410)
+        AddButton(Button1, "&Preview Colors", 12, 110)
+        AddButton(back, "< &Back", 240, 78)
+        AddButton(nextt, "&Next >", 325, 78)
+        AddButton(finish, "&Finish", 410, 78)
         finish.Enabled = False
         ClientSize = New Size(500, 385)
         FormBorderStyle = FormBorderStyle.FixedDialog
@@ -97,9 +97,9 @@ Public Class Wizard
         End If
     End Sub
 
-    Private Sub AddButton(ByVal button As Button, ByVal caption As String, ByVal left As Integer)
+    Private Sub AddButton(ByVal button As Button, ByVal caption As String, ByVal left As Integer, ByVal width As Integer)
         button.Text = caption
-        button.SetBounds(left, 345, If(button Is Button1, 110, 78), 28)
+        button.SetBounds(left, 345, width, 28)
         Controls.Add(button)
     End Sub
 

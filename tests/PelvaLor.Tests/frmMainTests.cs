@@ -28,10 +28,10 @@ namespace PelvaLor.Tests
             return group.Nodes.Cast<TreeNode>().Select(node => node.Text).ToArray();
         }
 
-        private bool[] ProjectItemsEnabled()
+        private static bool[] ProjectItemsEnabled(frmMain window)
         {
-            return new[] { main.projectMenu.Enabled, main.wizardMenu.Enabled, main.saveProjectToolStripMenuItem.Enabled,
-                main.closeProjectToolStripMenuItem.Enabled, main.toolStripOpenProjectFolder.Enabled };
+            return new[] { window.projectMenu.Enabled, window.wizardMenu.Enabled, window.saveProjectToolStripMenuItem.Enabled,
+                window.closeProjectToolStripMenuItem.Enabled, window.toolStripOpenProjectFolder.Enabled };
         }
 
         [Fact]
@@ -45,8 +45,7 @@ namespace PelvaLor.Tests
                 timer.Dispose();
                 frmMain started = (frmMain)Application.OpenForms["frmMain"];
                 groups = started.projectTree.Nodes.Cast<TreeNode>().Select(node => node.Text + node.Nodes.Count).ToArray();
-                enabled = new[] { started.projectMenu.Enabled, started.wizardMenu.Enabled, started.saveProjectToolStripMenuItem.Enabled,
-                    started.closeProjectToolStripMenuItem.Enabled, started.toolStripOpenProjectFolder.Enabled };
+                enabled = ProjectItemsEnabled(started);
                 started.Close();
             };
             main.Close();
@@ -78,7 +77,7 @@ namespace PelvaLor.Tests
             Assert.Equal(2, main.dat.Nodes["smilies.dat"].SelectedImageIndex);
             Assert.StartsWith("My Forum - ", main.Text);
             Assert.Equal(folder, main.projectPath);
-            Assert.Equal(new[] { true, true, true, true, true }, ProjectItemsEnabled());
+            Assert.Equal(new[] { true, true, true, true, true }, ProjectItemsEnabled(main));
         }
 
         [Fact]
@@ -91,7 +90,7 @@ namespace PelvaLor.Tests
 
             Assert.Equal(title, main.Text);
             Assert.Null(main.projectPath);
-            Assert.Equal(new bool[5], ProjectItemsEnabled());
+            Assert.Equal(new bool[5], ProjectItemsEnabled(main));
             Assert.All(main.projectTree.Nodes.Cast<TreeNode>(), group => Assert.Empty(group.Nodes));
         }
     }
