@@ -61,7 +61,8 @@ namespace PelvaLor
 
             this.toolStripOpenProjectFolder = new ToolStripButton("Open Project Folder");
             this.toolStripOpenProjectFolder.Enabled = false;
-            ToolStrip toolStrip = new ToolStrip(this.toolStripOpenProjectFolder);
+            ToolStrip toolStrip = new ToolStrip();
+            toolStrip.Items.Add(this.toolStripOpenProjectFolder);
 
             this.Controls.Add(this.projectTree);
             this.Controls.Add(toolStrip);

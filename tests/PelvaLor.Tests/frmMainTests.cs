@@ -39,6 +39,8 @@ namespace PelvaLor.Tests
         {
             string[] groups = null;
             bool[] enabled = null;
+            ToolStrip buttonOwner = null;
+            Control buttonWindow = null;
             Timer timer = new Timer();
             timer.Tick += delegate
             {
@@ -46,6 +48,8 @@ namespace PelvaLor.Tests
                 frmMain started = (frmMain)Application.OpenForms["frmMain"];
                 groups = started.projectTree.Nodes.Cast<TreeNode>().Select(node => node.Text + node.Nodes.Count).ToArray();
                 enabled = ProjectItemsEnabled(started);
+                buttonOwner = started.toolStripOpenProjectFolder.Owner;
+                buttonWindow = buttonOwner == null ? null : buttonOwner.Parent;
                 started.Close();
             };
             main.Close();
@@ -55,6 +59,8 @@ namespace PelvaLor.Tests
 
             Assert.Equal(new[] { "css0", "html0", "js0", "txt0", "dat0" }, groups);
             Assert.Equal(new bool[5], enabled);
+            Assert.IsType<ToolStrip>(buttonOwner);
+            Assert.Equal("frmMain", buttonWindow.Name);
         }
 
         [Fact]
