@@ -219,6 +219,7 @@ namespace PelvaLor
             // Peek returns -1 at end of stream, which ends the loop.
             while (tr.Peek() > -1)
                 contents.Add(tr.ReadLine());
+            tr.Close();
             return contents;
         }
 
@@ -288,7 +289,7 @@ namespace PelvaLor
                 int start = 0;
                 int end = checker.Length;
                 // Test for a css class bracket incase it contains one.
-                if ((checker.Contains("{") && !checker.Contains(";")) || (checker.Contains(";") && checker.Contains("}")))
+                if ((checker.Contains("{") && !checker.Contains(";")) || (checker.Contains("{") && checker.Contains(";") && checker.Contains("}")))
                 {
                     //Test if we have a css id, if we do store where it starts.
                     if (checker.Contains("#"))
@@ -304,35 +305,24 @@ namespace PelvaLor
                     CSSClass cssclass = new CSSClass();
                     cssclass.Name = cssid;
                     CSSClasses.Add(classcounter, cssclass);
-                    this.parseCSSProperties(file, cssclass);
+                    this.parseCSSProperties(file, cssclass, i);
                     classcounter++;
                 }
             }
         }
 
         /// <summary>
-        /// Re-finds the rule by name and reads declarations up to the first line containing "}".
+        /// Reads declarations from the rule's selector line up to the first line containing "}";
+        /// declarations on the same line as "{" or "}" are not read.
         /// </summary>
-        private void parseCSSProperties(ArrayList file, CSSClass cssclass)
+        private void parseCSSProperties(ArrayList file, CSSClass cssclass, int line)
         {
             String checker = "";
             int counter = 0;
             cssclass.Properties.Clear();
-            String cssid = cssclass.Name;
 
-            int start = 0;
-            // The last line containing the name wins, so a name repeated later, or one that is
-            // part of another selector, moves the start there.
-            for (int i = 0; i < file.Count; i++)
-            {
-                checker = file[i].ToString();
-                if (checker.Contains(cssid))
-                {
-                    // Start on the line after the selector; declarations on the same line as "{"
-                    // are not read.
-                    start = i+1;
-                }
-            }
+            // A rule that closes on its selector line stops at once.
+            int start = line;
 
             for (int k = start; k < file.Count; k++)
             {

@@ -75,6 +75,20 @@ namespace PelvaLor.Tests
             Assert.Equal(".css", (string)XDocument.Load(Path.Combine(output, "template.xml")).Root.Attribute("filetype"));
         }
 
+        [Fact]
+        public void EachRuleReadsItsOwnPropertiesAndADeclarationClosingARuleStartsNoNewOne()
+        {
+            File.WriteAllLines(Path.Combine(theme, "template.css"), new[] {
+                ".small {", "    font-size: 9px;", "}", ".none {}",
+                ".smaller, .small b {", "    font-weight: bold;", "}",
+                "h1 {", "    margin: 0;", "    padding: 0; }" });
+
+            Parse();
+
+            Assert.Equal(new[] { "Template successfully parsed!" }, messages);
+            Assert.Equal(new[] { ".small{font-size=9px}", ".none{}", ".smaller, .small b{font-weight=bold}", "h1{margin=0}" }, Classes("template.xml"));
+        }
+
         [Theory]
         [InlineData("Unable to find smilies.html.", "smilies.html")]
         [InlineData("Unable to find template.html and theme.dat.", "template.html", "theme.dat")]
