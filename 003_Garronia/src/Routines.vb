@@ -94,12 +94,13 @@ Module Routines
         '   write
         ' ************************************
         writer.BaseStream.Seek(0, System.IO.SeekOrigin.End)
-        ' Each value is written between single quotes, exactly as typed in the wizard.
-        writer.WriteLine("name = '" & Wizard.themename.Text & "'")
-        writer.WriteLine("desc = '" & Wizard.description.Text & "'")
+        ' Each value is written between single quotes as typed in the wizard, with a backslash
+        ' before each backslash and single quote in it.
+        writer.WriteLine("name = '" & Wizard.themename.Text.Replace("\", "\\").Replace("'", "\'") & "'")
+        writer.WriteLine("desc = '" & Wizard.description.Text.Replace("\", "\\").Replace("'", "\'") & "'")
         writer.WriteLine("author = 'Dorvito Template Editor'")
-        writer.WriteLine("website = '" & Wizard.website.Text & "'")
-        writer.WriteLine("copyright = '" & Wizard.copyright.Text & "'")
+        writer.WriteLine("website = '" & Wizard.website.Text.Replace("\", "\\").Replace("'", "\'") & "'")
+        writer.WriteLine("copyright = '" & Wizard.copyright.Text.Replace("\", "\\").Replace("'", "\'") & "'")
         writer.WriteLine("preview = '0'")
         ' ************************************
         '   close
@@ -122,12 +123,6 @@ Module Routines
         writer.WriteLine("""http://www.w3.org/TR/xhtml11/DTD/xhtml11.dtd "">")
         writer.WriteLine("<html xmlns=""http://www.w3.org/1999/xhtml"" xml:lang=""en"">")
         writer.WriteLine("<head>")
-        ' This is a string comparison: any non-empty path sorts after "", so the logo tag is
-        ' written whenever the box holds anything, even a single space.
-        If Wizard.logopath.Text > "" Then
-            writer.WriteLine("<img src=""" & Wizard.logopath.Text & """ alt=""logo"">")
-        Else
-        End If
         ' The <blah v="$..."> tags are written literally and left for the board to fill in when it
         ' renders the page.
         writer.WriteLine("<title><blah v=""$title""> - <blah v=""$mbname""></title>")
@@ -148,6 +143,12 @@ Module Routines
         ' element unstyled.
         writer.WriteLine("<body class=""mainbg"">")
         writer.WriteLine("<div>")
+        ' This is a string comparison: any non-empty path sorts after "", so the logo tag is
+        ' written whenever the box holds anything, even a single space.
+        If Wizard.logopath.Text > "" Then
+            writer.WriteLine("<img src=""" & Wizard.logopath.Text & """ alt=""logo"" />")
+        Else
+        End If
         writer.WriteLine("<table cellpadding=""3"" width=""100%"">")
         writer.WriteLine("  <tr>")
         writer.WriteLine("   <td>")
@@ -734,9 +735,10 @@ Module Routines
     End Function
     Function DeleteFile(ByVal FileToDelete As String) As Boolean
 
-        ' A path that does not exist is skipped without raising an exception.
+        ' A path that does not exist is skipped without raising an exception, and gives False.
         If System.IO.File.Exists(FileToDelete) = True Then
             System.IO.File.Delete(FileToDelete)
+            DeleteFile = True
         End If
 
 

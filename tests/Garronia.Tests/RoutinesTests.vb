@@ -31,9 +31,9 @@ Public Class RoutinesTests
     End Sub
 
     <Theory>
-    <InlineData("images/logo.png", "<img src=""images/logo.png"" alt=""logo"">")>
-    <InlineData("", "<title><blah v=""$title""> - <blah v=""$mbname""></title>")>
-    Public Sub GenHtmlWritesTheLogoOnlyWhenItHasAPathAndTheFooterAsTyped(ByVal logo As String, ByVal afterHead As String)
+    <InlineData("images/logo.png", "<img src=""images/logo.png"" alt=""logo"" />")>
+    <InlineData("", "<table cellpadding=""3"" width=""100%"">")>
+    Public Sub GenHtmlWritesTheLogoOnlyWhenItHasAPathAndTheFooterAsTyped(ByVal logo As String, ByVal afterBodyDiv As String)
         Using New TestFolder()
             Wizard.logopath.Text = logo
             Wizard.footer.Text = "<p>Hosted at <b>home</b></p>"
@@ -41,7 +41,7 @@ Public Class RoutinesTests
             gen_html()
 
             Dim lines = File.ReadAllLines("template.html").ToList()
-            Assert.Equal(afterHead, lines(lines.IndexOf("<head>") + 1))
+            Assert.Equal(afterBodyDiv, lines(lines.IndexOf("<div>") + 1))
             Assert.Equal("<p>Hosted at <b>home</b></p>", lines(lines.LastIndexOf("</div>") - 1))
         End Using
     End Sub

@@ -96,7 +96,7 @@ Public Class WizardTests
             MDIParent1.WizardToolStripMenuItem.PerformClick()
             Wizard.nextt.PerformClick()
             Wizard.themename.Text = "Harbour"
-            Wizard.description.Text = "Blue and grey"
+            Wizard.description.Text = "Harbour's blue and grey"
             Wizard.website.Text = "http://localhost/"
             Wizard.copyright.Text = "(c) 2026 Harbour"
             Wizard.nextt.PerformClick()
@@ -106,7 +106,7 @@ Public Class WizardTests
             Wizard.finish.PerformClick()
 
             Assert.Empty(boxes.Messages)
-            Assert.Equal({"name = 'Harbour'", "desc = 'Blue and grey'", "author = 'Dorvito Template Editor'", "website = 'http://localhost/'",
+            Assert.Equal({"name = 'Harbour'", "desc = 'Harbour\'s blue and grey'", "author = 'Dorvito Template Editor'", "website = 'http://localhost/'",
                           "copyright = '(c) 2026 Harbour'", "preview = '0'"}, File.ReadAllLines("theme.dat"))
             Dim files = {"theme.dat", "template.html", "template.css"}.Select(Function(file) Path.Combine(test.Folder, file))
             Assert.Equal(files, MDIParent1.MdiChildren.Select(Function(child) child.Text).OrderBy(Function(text) Array.IndexOf(files.ToArray(), text)))
