@@ -322,9 +322,7 @@ namespace PelvaLor
             cssclass.Properties.Clear();
 
             // A rule that closes on its selector line stops at once.
-            int start = line;
-
-            for (int k = start; k < file.Count; k++)
+            for (int k = line; k < file.Count; k++)
             {
                 checker = file[k].ToString();
                 if (!checker.Contains("}"))

@@ -94,13 +94,12 @@ Module Routines
         '   write
         ' ************************************
         writer.BaseStream.Seek(0, System.IO.SeekOrigin.End)
-        ' Each value is written between single quotes as typed in the wizard, with a backslash
-        ' before each backslash and single quote in it.
-        writer.WriteLine("name = '" & Wizard.themename.Text.Replace("\", "\\").Replace("'", "\'") & "'")
-        writer.WriteLine("desc = '" & Wizard.description.Text.Replace("\", "\\").Replace("'", "\'") & "'")
+        ' Each value is written between single quotes as typed in the wizard.
+        writer.WriteLine("name = " & dat_quote(Wizard.themename.Text))
+        writer.WriteLine("desc = " & dat_quote(Wizard.description.Text))
         writer.WriteLine("author = 'Dorvito Template Editor'")
-        writer.WriteLine("website = '" & Wizard.website.Text.Replace("\", "\\").Replace("'", "\'") & "'")
-        writer.WriteLine("copyright = '" & Wizard.copyright.Text.Replace("\", "\\").Replace("'", "\'") & "'")
+        writer.WriteLine("website = " & dat_quote(Wizard.website.Text))
+        writer.WriteLine("copyright = " & dat_quote(Wizard.copyright.Text))
         writer.WriteLine("preview = '0'")
         ' ************************************
         '   close
@@ -108,6 +107,13 @@ Module Routines
         writer.Close()
 
     End Sub
+    ''' <summary>
+    ''' Puts a value between single quotes for theme.dat, with a backslash before each backslash
+    ''' and single quote in it.
+    ''' </summary>
+    Function dat_quote(ByVal value As String) As String
+        Return "'" & value.Replace("\", "\\").Replace("'", "\'") & "'"
+    End Function
     Sub gen_html()
         ' ************************************
         '   initlize HTML
