@@ -1,5 +1,4 @@
 using System;
-using System.CodeDom;
 using System.Windows.Forms;
 using System.Drawing;
 using Etier.IconHelper;
@@ -14,7 +13,7 @@ namespace PelvaLor
         /// by then.
         /// </summary>
         private frmMain main = (frmMain)Application.OpenForms["frmMain"];
-        private Etier.IconHelper.IconListManager _iconListManager;
+        private IconListManager _iconListManager;
 
         private ImageList _smallImageList = new ImageList();
         private ImageList _largeImageList = new ImageList();
@@ -109,7 +108,7 @@ namespace PelvaLor
             _smallImageList.ImageSize = new Size(16, 16);
             _largeImageList.ImageSize = new Size(32, 32);
 
-            _iconListManager = new Etier.IconHelper.IconListManager(_smallImageList, _largeImageList);
+            _iconListManager = new IconListManager(_smallImageList, _largeImageList);
 
             // Create and configure OpenFileDialog
             OpenFileDialog newOpenFileDialog = new OpenFileDialog();

@@ -156,48 +156,48 @@ namespace PelvaLor
                 ArrayList filecheck = new ArrayList();                
                 // Every file is checked, even after one is missing, so the error can name all the
                 // missing files at once.
-                FileInfo checkfilecss = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "template.css"));
-                FileInfo checkfilehtml = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "template.html"));
-                FileInfo checkfiledata = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "theme.dat"));
-                FileInfo checkfileacss = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "admintemplate.css"));
-                FileInfo checkfilesmilies = new FileInfo(Path.Combine(fbd.SelectedPath.ToString(), "smilies.html"));
+                FileInfo checkfilecss = new FileInfo(Path.Combine(fbd.SelectedPath, "template.css"));
+                FileInfo checkfilehtml = new FileInfo(Path.Combine(fbd.SelectedPath, "template.html"));
+                FileInfo checkfiledata = new FileInfo(Path.Combine(fbd.SelectedPath, "theme.dat"));
+                FileInfo checkfileacss = new FileInfo(Path.Combine(fbd.SelectedPath, "admintemplate.css"));
+                FileInfo checkfilesmilies = new FileInfo(Path.Combine(fbd.SelectedPath, "smilies.html"));
                 // Next free key in CSSFiles; it only advances when a stylesheet loads, keeping the
                 // keys contiguous.
-                int cssfilevariablestorage = 0;
+                int nextcssfilekey = 0;
                 if (!checkfilecss.Exists)
                     filecheck.Add("template.css");
                 else
                 {
-                    this.templatecsscontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "template.css"));
+                    this.templatecsscontents = this.loadTextFile(Path.Combine(fbd.SelectedPath, "template.css"));
                     // Add throws on a duplicate key, so a second load on the same parser fails
                     // here.
-                    CSSFiles.Add(cssfilevariablestorage, this.templatecsscontents);
-                    cssfilevariablestorage++;
+                    CSSFiles.Add(nextcssfilekey, this.templatecsscontents);
+                    nextcssfilekey++;
                 }
 
                 if (!checkfilehtml.Exists)
                     filecheck.Add("template.html");
                 else
-                    this.templatehtmlcontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "template.html"));
+                    this.templatehtmlcontents = this.loadTextFile(Path.Combine(fbd.SelectedPath, "template.html"));
 
                 if (!checkfiledata.Exists)
                     filecheck.Add("theme.dat");
                 else
-                    this.themedatacontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "theme.dat"));
+                    this.themedatacontents = this.loadTextFile(Path.Combine(fbd.SelectedPath, "theme.dat"));
 
                 if (!checkfileacss.Exists)
                     filecheck.Add("admintemplate.css");
                 else
                 {
-                    this.admincsscontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "admintemplate.css"));
-                    CSSFiles.Add(cssfilevariablestorage, this.admincsscontents);
-                    cssfilevariablestorage++;
+                    this.admincsscontents = this.loadTextFile(Path.Combine(fbd.SelectedPath, "admintemplate.css"));
+                    CSSFiles.Add(nextcssfilekey, this.admincsscontents);
+                    nextcssfilekey++;
                 }
 
                 if (!checkfilesmilies.Exists)
                     filecheck.Add("smilies.html");
                 else
-                    this.smiliescontents = this.loadTextFile(Path.Combine(fbd.SelectedPath.ToString(), "smilies.html"));
+                    this.smiliescontents = this.loadTextFile(Path.Combine(fbd.SelectedPath, "smilies.html"));
 
                 if (filecheck.Count > 0)
                 {
@@ -331,11 +331,11 @@ namespace PelvaLor
                     {
                         // Only the first two parts are used, so a value containing ":" is cut
                         // there. For "color: red;" the name is "color" and the value is "red".
-                        String[] propertystuffy = checker.Split(':');
-                        String cssproperty = propertystuffy[0].Trim();
+                        String[] propertyparts = checker.Split(':');
+                        String cssproperty = propertyparts[0].Trim();
                         // Drops the last character, taken as the ";". Trailing text after it would
                         // cut the wrong character.
-                        String cssvalue = propertystuffy[1].Substring(0, propertystuffy[1].Length - 1).Trim();
+                        String cssvalue = propertyparts[1].Substring(0, propertyparts[1].Length - 1).Trim();
                         CSSProperty csspr = new CSSProperty();
                         csspr.Name = cssproperty;
                         csspr.Value = cssvalue;
