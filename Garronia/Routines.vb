@@ -698,7 +698,6 @@ Module Routines
         child.Text = System.IO.Path.Combine(CurDir(), "template.html")
     End Sub
     Sub load_css()
-        Dim openFileDialog1 As New OpenFileDialog
         ' This must run after gen_css for the same reason as load_data.
         Dim child As New Doc
         child.MdiParent = MDIParent1
